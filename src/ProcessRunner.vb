@@ -96,7 +96,7 @@ Class ProcessRunner
                         If runningProcess.TotalProcessorTime.TotalMilliseconds = lastProcessorTime Then
                             If runningProcess.HasExited Then Exit Do
                             runningProcess.Kill()
-                            Logger.cfg(ResourceStrings.GetString(36210) & runningProcess.MainModule.FileName & ResourceStrings.GetString(33971) & runningProcess.TotalProcessorTime.TotalMilliseconds & ResourceStrings.GetString(33971) & lastProcessorTime, False)
+                            Logger.Log(ResourceStrings.GetString(36210) & runningProcess.MainModule.FileName & ResourceStrings.GetString(33971) & runningProcess.TotalProcessorTime.TotalMilliseconds & ResourceStrings.GetString(33971) & lastProcessorTime, False)
                             Exit Do
                         End If
                     End If

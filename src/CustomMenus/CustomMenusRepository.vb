@@ -95,7 +95,7 @@ Public Class CustomMenusRepository
         ' IsRootOnly is parsed as an integer, and only 1 means root only. A value that is not a
         ' number throws, and the caller drops this menu.
         Dim isRootOnly As Boolean = (Int32.Parse(settings("IsRootOnly")) = 1)
-        Return New TrayMenu(isRootOnly, settings("MenuText"), settings("Description"), settings("Image"), action)
+        Return New TrayMenu(isRootOnly, settings("Description"), settings("Image"), settings("MenuText"), action)
     End Function
 
     Private Function GetMenuActionFromSettings(actionSetting As IDictionary(Of String, String)) As ITrayMenuAction
@@ -178,13 +178,13 @@ Public Class CustomMenusRepository
     End Function
 
     ''' <summary>
-    ''' Parses "Url":"a%20b","X":"1" into URL = "a b" and X = "1". Keys are uppercased and values
-    ''' are URL-decoded. The text is split on every comma and colon, so a value holding either one
+    ''' Parses "Url":"a%20b","X":"1" into URL = "a b" and X = "1". Keys are uppercased and read
+    ''' without regard to case; values are URL-decoded. The text is split on every comma and colon, so a value holding either one
     ''' must be encoded as %2C or %3A. A duplicate key throws, and a pair with no colon throws
     ''' IndexOutOfRangeException.
     ''' </summary>
     Private Function GetMenuSettingsFromMenuString(menuString As String) As IDictionary(Of String, String)
-        Dim settings As New Dictionary(Of String, String)()
+        Dim settings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Dim keyPairs As [String]() = menuString.Split(New [Char]() {","c})
         For i As Integer = 0 To keyPairs.Length - 1
             Dim values As [String]() = keyPairs(i).Split(New [Char]() {":"c})

@@ -54,7 +54,7 @@ Public Class AppContext
         ChannelServices.RegisterChannel(New TcpClientChannel(), False)
         RemoteService = CType(Activator.GetObject(GetType(IRemoteService2), My.Settings.ServiceUrl), IRemoteService2)
         AboutForm = New frmAbout()
-        AboutForm.CreateControl()
+        ' Reading Handle makes the window handle that TrayHost's thread invokes on.
         Dim handle As IntPtr = AboutForm.Handle
         _customMenus = New CustomMenusRepository(New RegistryWrapper(), New SystemSettings(RegistryPaths.BaseKey), RemoteService, New UtilityFunctions(), New ClientCryptoFactory(), New LoggingHelper())
         _menu = New ContextMenuStrip()

@@ -42,7 +42,10 @@ Public Class LTLanguage
         Return key
     End Function
 
-    ''' <summary>Sets each chosen kind of text in the control's tree to its translation.</summary>
+    ''' <summary>
+    ''' Sets each chosen kind of text in the control's tree to its translation; what the user types
+    ''' in text boxes and lists is left alone.
+    ''' </summary>
     Public Sub SmartReplaceAllObjectTextRecursively(control As Control, replaceControls As Boolean, replaceFormText As Boolean, replaceToolStripItems As Boolean, replaceColumns As Boolean, replaceListItems As Boolean, replaceTreeNodes As Boolean, replaceToolTips As Boolean)
         If TypeOf control Is Form Then
             If replaceFormText Then control.Text = Translate(control.Text)

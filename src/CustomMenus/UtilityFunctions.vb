@@ -36,8 +36,13 @@ Namespace CustomMenus
             End Using
         End Sub
 
+        ''' <summary>Opens url with the system's handler: the shell on Windows, xdg-open elsewhere.</summary>
         Public Sub BrowseURL(url As String) Implements IUtilityFunctions.BrowseURL
-            Process.Start(url)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & url & """")
+            Else
+                Process.Start(url)
+            End If
         End Sub
 
         Public Function LoadImageFromURL(url As String) As Image Implements IUtilityFunctions.LoadImageFromURL

@@ -6,7 +6,8 @@ Imports System.Text
 Class ProcessRunner
     Implements IDisposable
     ''' <summary>
-    ''' RunProcess sets this to Nothing when it finishes, so each instance runs its process once.
+    ''' RunProcess disposes this and sets it to Nothing when it finishes, so each instance runs its
+    ''' process once.
     ''' </summary>
     Dim runningProcess As Process
     Dim startInfo As ProcessStartInfo
@@ -96,7 +97,7 @@ Class ProcessRunner
                         If runningProcess.TotalProcessorTime.TotalMilliseconds = lastProcessorTime Then
                             If runningProcess.HasExited Then Exit Do
                             runningProcess.Kill()
-                            Logger.Log(ResourceStrings.GetString(36210) & runningProcess.MainModule.FileName & ResourceStrings.GetString(33971) & runningProcess.TotalProcessorTime.TotalMilliseconds & ResourceStrings.GetString(33971) & lastProcessorTime, False)
+                            Logger.Log(ResourceStrings.GetString(36210) & startInfo.FileName & ResourceStrings.GetString(33971) & runningProcess.TotalProcessorTime.TotalMilliseconds & ResourceStrings.GetString(33971) & lastProcessorTime, False)
                             Exit Do
                         End If
                     End If
@@ -106,9 +107,12 @@ Class ProcessRunner
             End Try
         Catch ex As Exception
             result = ""
+            ' A tool that could not start gives the reason as its error text.
+            ErrorText = ex.Message
         End Try
-        ' The reader threads are not joined; this pause lets them store their text after exit.
-        Threading.Thread.Sleep(500)
+        ' The reader threads are joined, so the result holds all that the tool wrote.
+        If outputThread.IsAlive Then outputThread.Join()
+        If errorThread.IsAlive Then errorThread.Join()
         Try
             ' Error text comes before output text in the result.
             If (ErrorText Is Nothing) Then result = OutputText Else result = ErrorText + OutputText
@@ -117,6 +121,7 @@ Class ProcessRunner
         End Try
 
         errorThread = Nothing : outputThread = Nothing
+        Dispose()
         startInfo = Nothing : runningProcess = Nothing
         Return result
     End Function

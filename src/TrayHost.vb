@@ -50,8 +50,8 @@ Friend Class TrayHost
     End Property
 
     ''' <summary>
-    ''' These fields hold only the latest DelayInevitable request. A second call while a wait is
-    ''' running overwrites the values that running thread reads.
+    ''' These fields hold the latest DelayInevitable request. Each wait thread runs on its own copy,
+    ''' so a second call while a wait is running leaves that wait's values alone.
     ''' </summary>
     Private _callback As Action(Of Boolean)
     Private _promptMessage As String
@@ -75,7 +75,8 @@ Friend Class TrayHost
             Me._callback = endAction
             ' This is a background thread, so it does not keep the process alive at exit. The
             ' method returns at once.
-            Dim delayThread As Threading.Thread = New Threading.Thread(AddressOf DelayInevitableThread) With {.IsBackground = True}
+            Dim request As TrayHost = DirectCast(MemberwiseClone(), TrayHost)
+            Dim delayThread As Threading.Thread = New Threading.Thread(AddressOf request.DelayInevitableThread) With {.IsBackground = True}
             delayThread.Start()
         Catch ex As Exception
             Logger.ConsoleWriteLine(My.Resources.DebugDelayError & ex.Message, False)

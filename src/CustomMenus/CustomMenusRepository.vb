@@ -78,6 +78,8 @@ Public Class CustomMenusRepository
                     _menus.Add(item)
                 Catch ex As Exception
                     _logger.LogException(ex, String.Format("Error parsing a tray menu from registry key {0}", key.ToString()))
+                Finally
+                    key.Close()
                 End Try
             Next
             settingsKey.Close()
@@ -133,6 +135,8 @@ Public Class CustomMenusRepository
             _logger.LogException(ex, String.Format("Error parsing a tray menu from registry key {0}", key.ToString()))
             Return Nothing
         End Try
+        ' An action type with no action, such as an undefined number, leaves this menu out.
+        If trayMenu.Action Is Nothing Then Return Nothing
         ' Root-only menus are dropped when the process is not user-interactive.
         If trayMenu.IsRootOnly AndAlso (Not _systemSettings.IsUserInteractive()) Then Return Nothing
         Dim menuItem As ToolStripMenuItem = New ToolStripMenuItem(trayMenu.Text)
@@ -153,8 +157,8 @@ Public Class CustomMenusRepository
                     If subKey IsNot Nothing Then
                         Dim subMenu As ToolStripMenuItem = CreateTrayMenuFromRegistryKey(subKey)
                         If subMenu IsNot Nothing Then menuItem.DropDownItems.Add(subMenu)
+                        subKey.Close()
                     End If
-                    subKey.Close()
                 End If
             Next
         Else

@@ -46,22 +46,24 @@ Public Class HostTests
     Public Sub DelayInevitableEndsWithTrueAfterTheDeadlinePrompt()
         AppContext.AboutForm = New frmAbout()
         Dim handle As IntPtr = AppContext.AboutForm.Handle
-        Dim result As Integer = -1
-        Dim shown As String = Nothing
+        Dim results As New Concurrent.ConcurrentQueue(Of String)()
+        Dim shown As New HashSet(Of String)()
         Dim host As New TrayHost()
-        host.DelayInevitable(Sub(accepted) result = If(accepted, 1, 0), "Please%20restart", "Restarting%20now", 1, 0, 1, "Restart")
+        host.DelayInevitable(Sub(accepted) results.Enqueue("first " & accepted.ToString()), "Please%20restart", "Restarting%20now", 1, 0, 1, "Restart")
+        ' A second request while the first one waits keeps its own texts and end action.
+        host.DelayInevitable(Sub(accepted) results.Enqueue("second " & accepted.ToString()), "Please%20restart", "Second%20restart", 1, 0, 1, "Restart")
         ' The prompt is modal, so a timer looks at it from inside its message loop.
         Using watcher As New Timer With {.Interval = 100}
             AddHandler watcher.Tick, Sub()
                                          For Each form As Form In Application.OpenForms
                                              Dim message As Control() = form.Controls.Find("Message", False)
-                                             If message.Length > 0 Then shown = message(0).Text
+                                             If message.Length > 0 Then shown.Add(message(0).Text)
                                          Next
                                      End Sub
             watcher.Start()
-            Assert.True(PumpUntil(Function() result >= 0))
+            Assert.True(PumpUntil(Function() results.Count >= 2))
         End Using
-        Assert.Equal(1, result)
-        Assert.Equal("Restarting now", shown)
+        Assert.Equal({"first True", "second True"}, results.OrderBy(Function(r) r))
+        Assert.Equal({"Restarting now", "Second restart"}, shown.OrderBy(Function(t) t))
     End Sub
 End Class

@@ -9,6 +9,9 @@ Partial Public Class Report
     ''' </summary>
     Private ThisToolTip As ToolTip
 
+    ''' <summary>Retranslates this form when the culture changes; removed when the form is disposed.</summary>
+    Private RetranslateHandler As LTLanguage.CultureInfoChangedEventHandler
+
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -125,11 +128,16 @@ Partial Public Class Report
             ' translated too. The handler repeats it whenever the culture changes.
             AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
 
-            AddHandler AppContext.LanguageTool.CultureInfoChanged, Sub()
-                                                                       AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
-                                                                   End Sub
+            RetranslateHandler = Sub()
+                                     AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
+                                 End Sub
+            AddHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
         Catch
         End Try
+    End Sub
+
+    Private Sub Report_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If AppContext.LanguageTool IsNot Nothing Then RemoveHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
     End Sub
 
     Public Function GetEmailFromActDir(ByVal strUserName As String) As String
@@ -347,10 +355,13 @@ Partial Public Class Report
             ScreenCapture.TakeScreenShot(CType(AppContext.ScreenFile, String))
             Application.DoEvents()
             Try
-                ' An upload failure is swallowed, and the form still restores and switches to
-                ' the after-capture state.
+                ' An upload failure is shown, and the form restores without switching to the
+                ' after-capture state, so the user can take the screenshot again.
                 CType(AppContext.RemoteService, IRemoteService).SendScreenShot(ResourceStrings.GetString(47624) & CType(AppContext.ScreenFile, String))
             Catch ex As Exception
+                Me.WindowState = FormWindowState.Normal
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+                Exit Sub
             End Try
             Me.WindowState = FormWindowState.Normal
             MainToolStrip.Tag = 1

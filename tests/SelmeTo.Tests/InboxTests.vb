@@ -45,7 +45,7 @@ Public Class InboxTests
     End Function
 
     <Fact>
-    Public Sub GatherFilesListsGoodFilesAndStopsQuietlyAtABadOne()
+    Public Sub GatherFilesListsGoodFilesAndSkipsABadOne()
         WriteMessage("Sent", "First", 1)
         WriteMessage("Sent", "Second", 2)
         Using inbox As frmInbox = OpenInbox(0)
@@ -53,7 +53,7 @@ Public Class InboxTests
             Assert.Equal({"First|" & time & "|IT Desk|Ready", "Second|" & time & "|IT Desk|Ready"}, inbox.MessageList.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).OrderBy(Function(s) s))
             IO.File.WriteAllText(IO.Path.Combine(Folder("Sent"), "bad.xml"), "<Message />")
             inbox.GatherFiles(Folder("Sent"), "Ready")
-            Assert.True(inbox.MessageList.Items.Count < 3)
+            Assert.Equal(2, inbox.MessageList.Items.Count)
         End Using
     End Sub
 

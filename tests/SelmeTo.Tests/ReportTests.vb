@@ -65,12 +65,20 @@ Public Class ReportTests
                                                                             report.BeginInvoke(New Action(AddressOf report.CancelButton.PerformClick))
                                                                         End Sub
 
+    ''' <summary>How many handlers of Report forms the language tool's CultureInfoChanged holds.</summary>
+    Private Shared Function ReportHandlerCount() As Integer
+        Dim handlers As [Delegate] = DirectCast(GetType(LTLanguage).GetField("CultureInfoChangedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(AppContext.LanguageTool), [Delegate])
+        Return If(handlers Is Nothing, 0, handlers.GetInvocationList().Count(Function(handler) TypeOf handler.Target Is Report))
+    End Function
+
     <Fact>
     Public Sub RefusalsKeepTheWindowOpenAndSendNothing()
         Assert.Equal(2, Drive(Fill("jo@example.org", "", ""), Fill("jo@example.org", "not an address", "Printer"), StaysOpenThenCancel))
         Registry.LocalMachine.CreateSubKey(_settingsKey).SetValue("37", "True")
         Assert.Equal(1, Drive(Fill("jo", "", "Printer"), StaysOpenThenCancel))
         Assert.Empty(_service.Calls)
+        ' A closed report leaves no handler on the language tool.
+        Assert.Equal(0, ReportHandlerCount())
     End Sub
 
     <Fact>

@@ -13,6 +13,7 @@ Public Class LTLanguage
     Public Const LANGUAGE_SYSTEM_ROOT_TEXT As String = "SysInfo.SystemRoot"
     Public Const LANGUAGE_VM_VERSION_TEXT As String = "SysInfo.NetVersion"
     Public Const LANGUAGE_SYS_UP_TIME As String = "SysInfo.Uptime"
+    Public Const LANGUAGE_PROCESSOR_TEXT As String = "SysInfo.Processor"
     Public Const LANGUAGE_MEMORY_TEXT As String = "SysInfo.Memory"
     Public Const LANGUAGE_DISK_STORAGE As String = "SysInfo.Storage"
     Public Const LANGUAGE_NETWORK_ADAPTERS As String = "SysInfo.NetworkAdapters"

@@ -4,6 +4,9 @@ Imports System.Runtime.InteropServices
 
 Public Class frmSysInfo
 
+    ''' <summary>Retranslates this form when the culture changes; removed when the form is disposed.</summary>
+    Private RetranslateHandler As LTLanguage.CultureInfoChangedEventHandler
+
     ''' <summary>
     ''' Clear the shared reference so it no longer points at this form once it is closing.
     ''' </summary>
@@ -11,10 +14,15 @@ Public Class frmSysInfo
         AppContext.frmSysInfoForm = Nothing
     End Sub
 
+    Private Sub frmSysInfo_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If AppContext.LanguageTool IsNot Nothing Then RemoveHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
+    End Sub
+
     Private Sub frmSysInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' The logo from the resources replaces the icon set in the designer.
-        Dim Icon As Icon = Icon.FromHandle(My.Resources.LT_Logo.GetHicon)
+        ' The logo from the resources replaces the icon set in the designer. The tray's icon is
+        ' that logo, made once, so each opening takes no new icon handle.
+        Dim Icon As Icon = AppContext.TrayIcon
         Me.Icon = Icon
         Me.Cursor = Cursors.WaitCursor
 
@@ -26,7 +34,8 @@ Public Class frmSysInfo
 
         Try
             AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
-            AddHandler AppContext.LanguageTool.CultureInfoChanged, Sub() AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
+            RetranslateHandler = Sub() AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
+            AddHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
 
         Catch
             'no language loaded
@@ -69,12 +78,18 @@ Public Class frmSysInfo
 
                 'System Uptime
                 Dim uptime As TimeSpan = Nothing
-                ' The counter reports seconds since boot.
-                Dim counter As PerformanceCounter = New PerformanceCounter("System", "System Up Time")
-                If Not counter Is Nothing Then
-                    counter.NextValue() 'Need to dump the first value
-                    uptime = TimeSpan.FromSeconds(counter.NextValue())
-                End If
+                ' The counter reports seconds since boot. When it cannot be read, the error is
+                ' logged, the uptime shows zero and the rows below still follow.
+                Try
+                    Using counter As PerformanceCounter = New PerformanceCounter("System", "System Up Time")
+                        If Not counter Is Nothing Then
+                            counter.NextValue() 'Need to dump the first value
+                            uptime = TimeSpan.FromSeconds(counter.NextValue())
+                        End If
+                    End Using
+                Catch ex As Exception
+                    Logger.Log(ex.Message, False)
+                End Try
 
                 Dim Out As String = ""
                 ' With no whole day the day part is left out: 5400 s gives "1h 30m ", 93784 s
@@ -94,8 +109,8 @@ Public Class frmSysInfo
 
                         Using moC As ManagementObjectCollection = s.GetInstances
                             For Each mo As ManagementObject In moC
-                                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DOMAIN_NAME_TEXT, "Processor")).SubItems.Add(mo("Name").ToString)
-                                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_MEMORY_TEXT, "Memory")).SubItems.Add(CStr(CLng(mo("AddressWidth").ToString) \ 1024 \ 1024) & " GB")
+                                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_PROCESSOR_TEXT, "Processor")).SubItems.Add(mo("Name").ToString)
+                                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_MEMORY_TEXT, "Memory")).SubItems.Add(CStr(New Devices.ComputerInfo().TotalPhysicalMemory \ 1024UL \ 1024UL \ 1024UL) & " GB")
                                 mo.Dispose()
                                 mo = Nothing
                                 ' Only the first processor instance is listed.
@@ -161,7 +176,11 @@ Public Class frmSysInfo
         End With
 
         ' Run the text replacement again now that the list holds all its rows.
-        AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
+        Try
+            AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
+        Catch
+            'no language loaded
+        End Try
 
         Me.Cursor = Cursors.Default
 
@@ -244,7 +263,7 @@ Public Class frmSysInfo
                         pEnum = Scope.Primary.Handle
                         Dim ptmp As ServiceStatusEntry = Nothing
                         ' The entries form a linked list through Handle; a zero handle ends it.
-                        Do Until pEnum.ToInt32 = 0 'Need to make sure there are no blank values
+                        Do Until pEnum.ToInt64 = 0 'Need to make sure there are no blank values
                             NativeMethods.RtlMoveMemory(ptmp, pEnum, Marshal.SizeOf(ptmp))
 
                             .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_LIST, "DNS List")).SubItems.Add(ptmp.Name)
@@ -259,7 +278,7 @@ Public Class frmSysInfo
                         pEnumNext = Nothing
                         pEnumNext = Scope.Secondary.Handle
                         Dim nLp As ServiceStatusEntry = Nothing
-                        Do Until pEnumNext.ToInt32 = 0 'Need to make sure there are no blank values
+                        Do Until pEnumNext.ToInt64 = 0 'Need to make sure there are no blank values
                             NativeMethods.RtlMoveMemory(nLp, pEnumNext, Marshal.SizeOf(nLp))
 
                             .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_WIN_LIST, "WINS List")).SubItems.Add(nLp.Name)
@@ -269,14 +288,14 @@ Public Class frmSysInfo
                         .Items.Add("")
 
                         pValue = Scope.ParentHandle
-                        If pValue.ToInt32 <> 0 Then
+                        If pValue.ToInt64 <> 0 Then
                             ' The next structure is copied over Scope, so the fields read above
                             ' are gone after this line.
                             NativeMethods.RtlMoveMemory(Scope, pValue, Marshal.SizeOf(Scope))
                         End If
                         nLp = Nothing
                     End With
-                Loop Until pValue.ToInt32 = 0
+                Loop Until pValue.ToInt64 = 0
 
                 Scope = Nothing
             End If

@@ -68,6 +68,11 @@ Public Module TestHelpers
         Return done()
     End Function
 
+    ''' <summary>Each row of a list as its cells' texts joined with "|".</summary>
+    Public Function RowTexts(list As ListView) As IEnumerable(Of String)
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text)))
+    End Function
+
     Public Function LogText() As String
         Return If(IO.File.Exists(Logger.LogFile), IO.File.ReadAllText(Logger.LogFile), "")
     End Function

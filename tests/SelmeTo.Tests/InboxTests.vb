@@ -50,7 +50,7 @@ Public Class InboxTests
         WriteMessage("Sent", "Second", 2)
         Using inbox As frmInbox = OpenInbox(0)
             Dim time As String = DateTime.FromFileTime(134405568000000000).ToString()
-            Assert.Equal({"First|" & time & "|IT Desk|Ready", "Second|" & time & "|IT Desk|Ready"}, inbox.MessageList.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).OrderBy(Function(s) s))
+            Assert.Equal({"First|" & time & "|IT Desk|Ready", "Second|" & time & "|IT Desk|Ready"}, RowTexts(inbox.MessageList).OrderBy(Function(s) s))
             IO.File.WriteAllText(IO.Path.Combine(Folder("Sent"), "bad.xml"), "<Message />")
             inbox.GatherFiles(Folder("Sent"), "Ready")
             Assert.Equal(2, inbox.MessageList.Items.Count)

@@ -8,7 +8,7 @@ Public Class SysInfoTests
         Dim form As frmSysInfo = AppContext.frmSysInfoForm
         Try
             Assert.True(PumpUntil(Function() form.Cursor = Cursors.Default))
-            Return form.InfoList.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+            Return RowTexts(form.InfoList).ToList()
         Finally
             form.Close()
             PumpUntil(Function() form.IsDisposed)

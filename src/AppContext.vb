@@ -24,7 +24,7 @@ Public Class AppContext
     Public Shared ScreenFile As String = PathHelper.ApplyDataPath("ScreenShot.png")
     Public Shared frmSysInfoForm As frmSysInfo
     ''' <summary>The open Inbox window, Nothing when none is open.</summary>
-    Public Shared cfm As frmInbox
+    Public Shared InboxForm As frmInbox
 
     Private Shared _trayIcon As Icon
     Private Shared _current As AppContext
@@ -66,7 +66,7 @@ Public Class AppContext
     End Sub
 
     Private Shared Function NewMenuItem(name As String) As ToolStripMenuItem
-        Return New ToolStripMenuItem(LanguageTool.GetLanguageValue(name, name), Nothing, AddressOf cgw, name)
+        Return New ToolStripMenuItem(LanguageTool.GetLanguageValue(name, name), Nothing, AddressOf MenuItem_Click, name)
     End Function
 
     ''' <summary>The custom menus, read again each time the menu opens, above the built-in items.</summary>
@@ -89,13 +89,13 @@ Public Class AppContext
     End Sub
 
     ''' <summary>The built-in menu items' Click: acts on the item's Name.</summary>
-    Public Shared Sub cgw(sender As Object, e As EventArgs)
+    Public Shared Sub MenuItem_Click(sender As Object, e As EventArgs)
         Select Case DirectCast(sender, ToolStripItem).Name
             Case "Check In Ticket"
                 SubmitReport()
             Case "Inbox"
-                If cfm Is Nothing Then cfm = New frmInbox()
-                ShowWindow(cfm)
+                If InboxForm Is Nothing Then InboxForm = New frmInbox()
+                ShowWindow(InboxForm)
             Case "System Info"
                 If frmSysInfoForm Is Nothing Then frmSysInfoForm = New frmSysInfo()
                 ShowWindow(frmSysInfoForm)

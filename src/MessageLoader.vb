@@ -9,7 +9,7 @@ Public Class InboxMessage
     Public GroupID As String
     Public Text As String
     ''' <summary>The message's open questions: those that have no answer yet.</summary>
-    Public cio As New List(Of String)()
+    Public OpenQuestions As New List(Of String)()
 End Class
 
 Public Class MessageLoader
@@ -18,7 +18,7 @@ Public Class MessageLoader
     ''' Time (a Windows file time), CurrentGroupID and Message, and Question elements whose Answer
     ''' attribute is missing or empty for the open questions.
     ''' </summary>
-    Public Shared Function chy(path As String) As InboxMessage
+    Public Shared Function LoadMessage(path As String) As InboxMessage
         Dim document As New XmlDocument With {.XmlResolver = Nothing}
         document.Load(path)
         Dim detail As XmlElement = CType(document.GetElementsByTagName("SettingDetail")(0), XmlElement)
@@ -29,7 +29,7 @@ Public Class MessageLoader
             .GroupID = Field(detail, "CurrentGroupID"),
             .Text = Field(detail, "Message")}
         For Each question As XmlElement In detail.GetElementsByTagName("Question")
-            If question.GetAttribute("Answer") = "" Then message.cio.Add(HttpUtility.UrlDecode(question.InnerText))
+            If question.GetAttribute("Answer") = "" Then message.OpenQuestions.Add(HttpUtility.UrlDecode(question.InnerText))
         Next
         Return message
     End Function

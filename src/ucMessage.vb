@@ -6,7 +6,7 @@ Public Class ucMessage
     Public Event MessageFinished()
 
     ''' <summary>The message shown.</summary>
-    Public dey As InboxMessage
+    Public Message As InboxMessage
 
     Private ReadOnly _header As New Label With {.Dock = DockStyle.Top, .Height = 48, .Name = "Header"}
     Private ReadOnly _body As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ScrollBars = ScrollBars.Vertical, .Name = "Body"}
@@ -26,23 +26,23 @@ Public Class ucMessage
     End Sub
 
     ''' <summary>The first open question, empty when there is none.</summary>
-    Public Function qe() As String
-        If dey Is Nothing OrElse dey.cio.Count = 0 Then Return ""
-        Return dey.cio(0)
+    Public Function FirstOpenQuestion() As String
+        If Message Is Nothing OrElse Message.OpenQuestions.Count = 0 Then Return ""
+        Return Message.OpenQuestions(0)
     End Function
 
     ''' <summary>Shows the message and, when question is not empty, the question with an answer box.</summary>
-    Public Sub qc(question As String)
-        qd(False)
+    Public Sub ShowQuestion(question As String)
+        ShowMessage(False)
         _questionLabel.Text = question
         _answer.Text = ""
         _questionPanel.Visible = Not String.IsNullOrEmpty(question)
     End Sub
 
     ''' <summary>Shows the message without questions, its text editable when editable is True.</summary>
-    Public Sub qd(editable As Boolean)
-        _header.Text = String.Format("{0}{3}{1}{3}{2}", dey.Subject, dey.From, dey.Time, vbCrLf)
-        _body.Text = dey.Text
+    Public Sub ShowMessage(editable As Boolean)
+        _header.Text = String.Format("{0}{3}{1}{3}{2}", Message.Subject, Message.From, Message.Time, vbCrLf)
+        _body.Text = Message.Text
         _body.ReadOnly = Not editable
         _questionPanel.Visible = False
     End Sub

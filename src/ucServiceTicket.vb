@@ -5,7 +5,7 @@ Public Class ucServiceTicket
     Public Event CommentAdded(AllComments As String, AllCommentsByte As Integer)
 
     ''' <summary>The ticket's group ID.</summary>
-    Public dgi As Integer
+    Public GroupID As Integer
 
     Private ReadOnly _header As New Label With {.Dock = DockStyle.Top, .Height = 48, .Name = "Header"}
     Private ReadOnly _body As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Name = "Body"}
@@ -16,11 +16,11 @@ Public Class ucServiceTicket
     Public Sub New()
         _addButton.Text = AppContext.LanguageTool.GetLanguageValue("Add Comment", "")
         Controls.AddRange(New Control() {_body, _comment, _addButton, _header})
-        AddHandler _addButton.Click, Sub() RaiseEvent CommentAdded(_comment.Text, dgi)
+        AddHandler _addButton.Click, Sub() RaiseEvent CommentAdded(_comment.Text, GroupID)
     End Sub
 
     ''' <summary>The sender.</summary>
-    Public Property dgj As String
+    Public Property From As String
         Get
             Return _from
         End Get
@@ -31,7 +31,7 @@ Public Class ucServiceTicket
     End Property
 
     ''' <summary>The subject.</summary>
-    Public Property dgk As String
+    Public Property Subject As String
         Get
             Return _subject
         End Get
@@ -42,7 +42,7 @@ Public Class ucServiceTicket
     End Property
 
     ''' <summary>The time.</summary>
-    Public Property dgl As String
+    Public Property Time As String
         Get
             Return _time
         End Get
@@ -53,7 +53,7 @@ Public Class ucServiceTicket
     End Property
 
     ''' <summary>The ticket's text.</summary>
-    Public Property dgm As String
+    Public Property Message As String
         Get
             Return _body.Text
         End Get

@@ -60,7 +60,7 @@ Public Class InboxTests
     <Fact>
     Public Sub AnOpenQuestionIsShownAndItsAnswerSent()
         Dim path As String = WriteMessage("Sent", "Restart", 3, "<Question Answer=""yes"">Saved%3F</Question><Question>Reboot%20tonight%3F</Question>")
-        Assert.Equal({"Reboot tonight?"}, MessageLoader.chy(path).cio)
+        Assert.Equal({"Reboot tonight?"}, MessageLoader.LoadMessage(path).OpenQuestions)
         Using inbox As frmInbox = OpenInbox(0)
             Assert.False(inbox.DeleteButton.Enabled)
             Assert.Equal("Reboot tonight?", Find(Of Label)(inbox.ContentPanel, "Question").Text)

@@ -45,7 +45,7 @@ Public Class ReportTests
                                         End If
                                     End Sub
             driver.Start()
-            AppContext.cgw(New ToolStripMenuItem("Check In Ticket", Nothing, Nothing, "Check In Ticket"), EventArgs.Empty)
+            AppContext.MenuItem_Click(New ToolStripMenuItem("Check In Ticket", Nothing, Nothing, "Check In Ticket"), EventArgs.Empty)
         End Using
         Return boxes
     End Function

@@ -4,7 +4,7 @@ Public Class SysInfoTests
     ''' its rows; the window is closed and gone before this returns.
     ''' </summary>
     Private Shared Function SysInfoRows() As List(Of String)
-        AppContext.cgw(New ToolStripMenuItem("System Info", Nothing, Nothing, "System Info"), EventArgs.Empty)
+        AppContext.MenuItem_Click(New ToolStripMenuItem("System Info", Nothing, Nothing, "System Info"), EventArgs.Empty)
         Dim form As frmSysInfo = AppContext.frmSysInfoForm
         Try
             Assert.True(PumpUntil(Function() form.Cursor = Cursors.Default))

@@ -276,7 +276,7 @@ Partial Class Report
         '
         'SaveButton
         '
-        Me.SaveButton.Image = My.Resources.dct
+        Me.SaveButton.Image = My.Resources.SaveImage
         Me.SaveButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.SaveButton.Name = "SaveButton"
         Me.SaveButton.Size = New System.Drawing.Size(53, 22)
@@ -286,7 +286,7 @@ Partial Class Report
         '
         'CancelButton
         '
-        Me.CancelButton.Image = My.Resources.dcm
+        Me.CancelButton.Image = My.Resources.CancelImage
         Me.CancelButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.CancelButton.Name = "CancelButton"
         Me.CancelButton.Size = New System.Drawing.Size(63, 22)
@@ -297,7 +297,7 @@ Partial Class Report
         'FilterDropDownButton
         '
         Me.FilterDropDownButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FilterAllItem, Me.FilterOpenItem, Me.FilterClosedItem, Me.FilterOtherItem})
-        Me.FilterDropDownButton.Image = My.Resources.dda
+        Me.FilterDropDownButton.Image = My.Resources.FilterOpenImage
         Me.FilterDropDownButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.FilterDropDownButton.Name = "FilterDropDownButton"
         Me.FilterDropDownButton.Size = New System.Drawing.Size(97, 22)
@@ -338,7 +338,7 @@ Partial Class Report
         '
         'SendButton
         '
-        Me.SendButton.Image = My.Resources.ddh
+        Me.SendButton.Image = My.Resources.SendImage
         Me.SendButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.SendButton.Name = "SendButton"
         Me.SendButton.Size = New System.Drawing.Size(123, 22)

@@ -380,15 +380,15 @@ Partial Public Class Report
 
         Select Case DirectCast(sender, System.Windows.Forms.ToolStripMenuItem).Name
             Case "FilterAllItem"
-                FilterDropDownButton.Image = My.Resources.dcz
+                FilterDropDownButton.Image = My.Resources.FilterAllImage
             Case "FilterOpenItem"
-                FilterDropDownButton.Image = My.Resources.dda
+                FilterDropDownButton.Image = My.Resources.FilterOpenImage
             Case "FilterClosedItem"
-                FilterDropDownButton.Image = My.Resources.dcy
+                FilterDropDownButton.Image = My.Resources.FilterClosedImage
             Case "FilterOtherItem"
-                FilterDropDownButton.Image = My.Resources.dcx
+                FilterDropDownButton.Image = My.Resources.FilterOtherImage
             Case Else
-                FilterDropDownButton.Image = My.Resources.dda
+                FilterDropDownButton.Image = My.Resources.FilterOpenImage
         End Select
     End Sub
 

@@ -203,7 +203,7 @@ Partial Class frmInbox
         'RefreshButton
         '
         Me.RefreshButton.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
-        Me.RefreshButton.Image = My.Resources.ddj
+        Me.RefreshButton.Image = My.Resources.RefreshImage
         Me.RefreshButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.RefreshButton.Name = "btnOpenIssue"
         Me.RefreshButton.Size = New System.Drawing.Size(66, 22)
@@ -211,7 +211,7 @@ Partial Class frmInbox
         '
         'DeleteButton
         '
-        Me.DeleteButton.Image = My.Resources.dcr
+        Me.DeleteButton.Image = My.Resources.DeleteImage
         Me.DeleteButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.DeleteButton.Name = "tsbCheckIn"
         Me.DeleteButton.Size = New System.Drawing.Size(109, 22)
@@ -219,7 +219,7 @@ Partial Class frmInbox
         '
         'OpenButton
         '
-        Me.OpenButton.Image = My.Resources.ddf
+        Me.OpenButton.Image = My.Resources.OpenImage
         Me.OpenButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.OpenButton.Name = "tsbSave"
         Me.OpenButton.Size = New System.Drawing.Size(126, 22)
@@ -227,7 +227,7 @@ Partial Class frmInbox
         '
         'UpdateButton
         '
-        Me.UpdateButton.Image = My.Resources.ddp
+        Me.UpdateButton.Image = My.Resources.UpdateImage
         Me.UpdateButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.UpdateButton.Name = "tsbSend"
         Me.UpdateButton.Size = New System.Drawing.Size(100, 22)

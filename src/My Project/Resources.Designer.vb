@@ -89,75 +89,75 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property dcm As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property CancelImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dcm")
+                Return GetImage("CancelImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dcr As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property DeleteImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dcr")
+                Return GetImage("DeleteImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dct As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property SaveImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dct")
+                Return GetImage("SaveImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dcx As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property FilterOtherImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dcx")
+                Return GetImage("FilterOtherImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dcy As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property FilterClosedImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dcy")
+                Return GetImage("FilterClosedImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dcz As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property FilterAllImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dcz")
+                Return GetImage("FilterAllImage")
             End Get
         End Property
 
-        Friend ReadOnly Property dda As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property FilterOpenImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("dda")
+                Return GetImage("FilterOpenImage")
             End Get
         End Property
 
-        Friend ReadOnly Property ddd As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property InboxImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("ddd")
+                Return GetImage("InboxImage")
             End Get
         End Property
 
-        Friend ReadOnly Property ddf As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property OpenImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("ddf")
+                Return GetImage("OpenImage")
             End Get
         End Property
 
-        Friend ReadOnly Property ddh As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property SendImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("ddh")
+                Return GetImage("SendImage")
             End Get
         End Property
 
-        Friend ReadOnly Property ddj As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property RefreshImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("ddj")
+                Return GetImage("RefreshImage")
             End Get
         End Property
 
-        Friend ReadOnly Property ddp As Global.System.Drawing.Bitmap
+        Friend ReadOnly Property UpdateImage As Global.System.Drawing.Bitmap
             Get
-                Return GetImage("ddp")
+                Return GetImage("UpdateImage")
             End Get
         End Property
     End Module

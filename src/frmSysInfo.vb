@@ -197,107 +197,107 @@ Public Class frmSysInfo
             Dim lBuflen As Integer = 0
 
             If CompatibilityHelper.IsCompatible(modEnums.Compatiblity.WinNT) Then
-                Dim Scope As ProcessDescriptor
+                Dim adapter As ProcessDescriptor
                 Dim lStatus As Integer
 
                 ' The first call passes no buffer to learn the size needed in lBuflen; 111 is
                 ' ERROR_BUFFER_OVERFLOW, the expected answer to that call.
-                lStatus = NativeMethods.GetNetworkParams(Nothing, lBuflen)
+                lStatus = NativeMethods.GetAdaptersInfo(Nothing, lBuflen)
                 If lStatus <> 0 And lStatus <> 111 Then Exit Sub
 
-                Dim sHostName As String
+                Dim valueText As String
                 ' A VB array bound is its last index, so this gives lBuflen + 1 bytes.
                 Dim bBytes(lBuflen) As Byte
-                Scope = New ProcessDescriptor
-                lStatus = NativeMethods.GetNetworkParams(bBytes, lBuflen)
+                adapter = New ProcessDescriptor
+                lStatus = NativeMethods.GetAdaptersInfo(bBytes, lBuflen)
                 If lStatus <> 0 Then Exit Sub
                 ' Only the head structure is copied out of the buffer; the pointers it holds are
                 ' followed below.
-                NativeMethods.RtlMoveMemory(Scope, bBytes, Marshal.SizeOf(Scope))
+                NativeMethods.RtlMoveMemory(adapter, bBytes, Marshal.SizeOf(adapter))
 
                 Dim pEnum, pEnumNext As IntPtr
                 Dim pValue As IntPtr = Nothing
 
-                ' Each pass lists one structure, then moves on through ParentHandle until that is
+                ' Each pass lists one structure, then moves on through NextAdapter until that is
                 ' zero.
                 Do
-                    Select Case Scope.Priority
+                    Select Case adapter.Type
                         Case 6
-                            sHostName = "Hybrid"
+                            valueText = "Hybrid"
                         Case 9
-                            sHostName = "Mixed"
+                            valueText = "Mixed"
                         Case 15
-                            sHostName = "Broadcast"
+                            valueText = "Broadcast"
                         Case 23
-                            sHostName = "Hybrid"
+                            valueText = "Hybrid"
                         Case 24
-                            sHostName = "P2P"
+                            valueText = "P2P"
                         Case 28
-                            sHostName = "Smart"
+                            valueText = "Smart"
                         Case Else
-                            sHostName = "Unknown"
+                            valueText = "Unknown"
                     End Select
 
                     With InfoList
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_NODE_TYPE, "Node Type")).SubItems.Add(sHostName)
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_HOST_NAME, "Host Name")).SubItems.Add(Scope.Title)
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_NODE_TYPE, "Node Type")).SubItems.Add(valueText)
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_HOST_NAME, "Host Name")).SubItems.Add(adapter.AdapterName)
 
-                        sHostName = ""
-                        ' Flags gives how many bytes of Reserved to show, as two-digit hex joined
-                        ' by dashes: bytes 10 and 1 give "0A-01".
-                        For i As Integer = 0 To Scope.Flags - 1
-                            If i = Scope.Flags - 1 Then
-                                sHostName &= Hex(Scope.Reserved(i)).PadLeft(2, "0"c)
+                        valueText = ""
+                        ' AddressLength gives how many bytes of Address to show, as two-digit hex
+                        ' joined by dashes: bytes 10 and 1 give "0A-01".
+                        For i As Integer = 0 To adapter.AddressLength - 1
+                            If i = adapter.AddressLength - 1 Then
+                                valueText &= Hex(adapter.Address(i)).PadLeft(2, "0"c)
                             Else
-                                sHostName &= Hex(Scope.Reserved(i)).PadLeft(2, "0"c) & "-"
+                                valueText &= Hex(adapter.Address(i)).PadLeft(2, "0"c) & "-"
                             End If
                         Next
 
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_SCOPE_INFO, "Scope ID")).SubItems.Add(sHostName)
-                        sHostName = ""
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_SCOPE_INFO, "Scope ID")).SubItems.Add(valueText)
+                        valueText = ""
 
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_LIST, "DNS List")).SubItems.Add(Scope.Primary.Name)
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_END, "DNS End")).SubItems.Add(Scope.Primary.Group)
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_LIST, "DNS List")).SubItems.Add(adapter.IpAddressList.IpAddress)
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_END, "DNS End")).SubItems.Add(adapter.IpAddressList.IpMask)
 
                         pEnum = IntPtr.Zero
-                        pEnum = Scope.Primary.Handle
-                        Dim ptmp As ServiceStatusEntry = Nothing
-                        ' The entries form a linked list through Handle; a zero handle ends it.
+                        pEnum = adapter.IpAddressList.NextAddress
+                        Dim ipAddress As ServiceStatusEntry = Nothing
+                        ' The entries form a linked list through NextAddress; a zero pointer ends it.
                         Do Until pEnum.ToInt64 = 0 'Need to make sure there are no blank values
-                            NativeMethods.RtlMoveMemory(ptmp, pEnum, Marshal.SizeOf(ptmp))
+                            NativeMethods.RtlMoveMemory(ipAddress, pEnum, Marshal.SizeOf(ipAddress))
 
-                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_LIST, "DNS List")).SubItems.Add(ptmp.Name)
-                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_END, "DNS End")).SubItems.Add(ptmp.Group)
-                            pEnum = ptmp.Handle
+                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_LIST, "DNS List")).SubItems.Add(ipAddress.IpAddress)
+                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DNS_END, "DNS End")).SubItems.Add(ipAddress.IpMask)
+                            pEnum = ipAddress.NextAddress
                         Loop
-                        ptmp = Nothing
+                        ipAddress = Nothing
 
                         'Yes lets take the first WinsServer stuff.
-                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_WIN_LIST, "WINS List")).SubItems.Add(Scope.Secondary.Name)
+                        .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_WIN_LIST, "WINS List")).SubItems.Add(adapter.PrimaryWinsServer.IpAddress)
 
                         pEnumNext = Nothing
-                        pEnumNext = Scope.Secondary.Handle
-                        Dim nLp As ServiceStatusEntry = Nothing
+                        pEnumNext = adapter.PrimaryWinsServer.NextAddress
+                        Dim winsServer As ServiceStatusEntry = Nothing
                         Do Until pEnumNext.ToInt64 = 0 'Need to make sure there are no blank values
-                            NativeMethods.RtlMoveMemory(nLp, pEnumNext, Marshal.SizeOf(nLp))
+                            NativeMethods.RtlMoveMemory(winsServer, pEnumNext, Marshal.SizeOf(winsServer))
 
-                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_WIN_LIST, "WINS List")).SubItems.Add(nLp.Name)
-                            pEnumNext = nLp.Handle
+                            .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_WIN_LIST, "WINS List")).SubItems.Add(winsServer.IpAddress)
+                            pEnumNext = winsServer.NextAddress
                         Loop
 
                         .Items.Add("")
 
-                        pValue = Scope.ParentHandle
+                        pValue = adapter.NextAdapter
                         If pValue.ToInt64 <> 0 Then
-                            ' The next structure is copied over Scope, so the fields read above
+                            ' The next structure is copied over adapter, so the fields read above
                             ' are gone after this line.
-                            NativeMethods.RtlMoveMemory(Scope, pValue, Marshal.SizeOf(Scope))
+                            NativeMethods.RtlMoveMemory(adapter, pValue, Marshal.SizeOf(adapter))
                         End If
-                        nLp = Nothing
+                        winsServer = Nothing
                     End With
                 Loop Until pValue.ToInt64 = 0
 
-                Scope = Nothing
+                adapter = Nothing
             End If
 
         Catch ex As Exception

@@ -1,5 +1,4 @@
 Imports System.Security.Principal
-Imports ConnectWise.System.Wrappers
 Imports SelmeTo.Logging
 
 #Region "structures, enums, consts, and API functions"

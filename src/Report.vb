@@ -173,7 +173,6 @@ Partial Public Class Report
                 End Using
             End Using
         Catch ex As Exception
-            Dim err As String = ex.Message
             strEmail = ""
         End Try
 
@@ -352,12 +351,12 @@ Partial Public Class Report
             Application.DoEvents()
             Threading.Thread.Sleep(1000)
             Application.DoEvents()
-            ScreenCapture.TakeScreenShot(CType(AppContext.ScreenFile, String))
+            ScreenCapture.TakeScreenShot(AppContext.ScreenFile)
             Application.DoEvents()
             Try
                 ' An upload failure is shown, and the form restores without switching to the
                 ' after-capture state, so the user can take the screenshot again.
-                CType(AppContext.RemoteService, IRemoteService).SendScreenShot(ResourceStrings.GetString(47624) & CType(AppContext.ScreenFile, String))
+                AppContext.RemoteService.SendScreenShot(ResourceStrings.GetString(47624) & AppContext.ScreenFile)
             Catch ex As Exception
                 Me.WindowState = FormWindowState.Normal
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation)
@@ -372,10 +371,10 @@ Partial Public Class Report
     Private Sub TrayOption_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilterAllItem.Click, FilterOpenItem.Click, FilterClosedItem.Click, FilterOtherItem.Click
         ' The four items behave like radio buttons: all are cleared, then the clicked one is
         ' checked.
-        DirectCast(FilterAllItem, System.Windows.Forms.ToolStripMenuItem).Checked = False
-        DirectCast(FilterClosedItem, System.Windows.Forms.ToolStripMenuItem).Checked = False
-        DirectCast(FilterOpenItem, System.Windows.Forms.ToolStripMenuItem).Checked = False
-        DirectCast(FilterOtherItem, System.Windows.Forms.ToolStripMenuItem).Checked = False
+        FilterAllItem.Checked = False
+        FilterClosedItem.Checked = False
+        FilterOpenItem.Checked = False
+        FilterOtherItem.Checked = False
         DirectCast(sender, System.Windows.Forms.ToolStripMenuItem).Checked = True
 
         Select Case DirectCast(sender, System.Windows.Forms.ToolStripMenuItem).Name

@@ -16,7 +16,7 @@ Friend Class TrayHost
         Dim obFn As Object = Nothing
 
         Try
-            obFn = CType(AppContext.RemoteService, IRemoteService).MessageFromTray(ConsoleNumber, CommandNumber, Param)
+            obFn = AppContext.RemoteService.MessageFromTray(ConsoleNumber, CommandNumber, Param)
         Catch ex As Exception
             Logger.ConsoleWriteLine(My.Resources.DebugCallError & ex.Message, False)
         End Try

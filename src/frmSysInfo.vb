@@ -22,8 +22,7 @@ Public Class frmSysInfo
 
         ' The logo from the resources replaces the icon set in the designer. The tray's icon is
         ' that logo, made once, so each opening takes no new icon handle.
-        Dim Icon As Icon = AppContext.TrayIcon
-        Me.Icon = Icon
+        Me.Icon = AppContext.TrayIcon
         Me.Cursor = Cursors.WaitCursor
 
         ' BeginInvoke queues GetSysInfo on this same UI thread to run after Load returns, so the
@@ -66,11 +65,11 @@ Public Class frmSysInfo
                 ' Clearing first means a second run replaces the rows instead of adding to them.
                 .Items.Clear()
                 .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_VERSION_INFO, "Version")).SubItems.Add(ConfigStore.ProgramVersion.ToString())
-                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_MACHINE_NAME_TEXT, "Machine Name")).SubItems.Add(Environment.MachineName.ToString)
+                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_MACHINE_NAME_TEXT, "Machine Name")).SubItems.Add(Environment.MachineName)
                 .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_DOMAIN_NAME_TEXT, "Domain")).SubItems.Add(Environment.UserDomainName)
                 .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_USER_NAME, "User Name")).SubItems.Add(Environment.UserDomainName & "\" & Environment.UserName)
                 .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_OS_VERSION_TEXT, "OS Version")).SubItems.Add(Environment.OSVersion.ToString())
-                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_SYSTEM_ROOT_TEXT, "System Root")).SubItems.Add(Environment.ExpandEnvironmentVariables("%WINDIR%").ToString())
+                .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_SYSTEM_ROOT_TEXT, "System Root")).SubItems.Add(Environment.ExpandEnvironmentVariables("%WINDIR%"))
                 .Items.Add(AppContext.LanguageTool.GetLanguageValue(LTLanguage.LANGUAGE_VM_VERSION_TEXT, ".NET Version")).SubItems.Add(Environment.Version.ToString())
                 ' An empty item serves as a blank separator row.
                 .Items.Add("")
@@ -142,13 +141,13 @@ Public Class frmSysInfo
                             If free < 1048576 Then 'can we represent this in MB?
                                 free = 0
                             Else
-                                free = CInt(free \ 1048576) ' convert to MB
+                                free = free \ 1048576 ' convert to MB
                             End If
 
                             If total < 1048576 Then 'can we represent this in MB?
                                 total = 0
                             Else
-                                total = CInt(total \ 1048576) ' convert to MB
+                                total = total \ 1048576 ' convert to MB
                             End If
 
                             val = drive.Name & " Total: " & total & " Free: " & free & " MB"

@@ -103,8 +103,7 @@ Public Class CustomMenusRepository
     Private Function GetMenuActionFromSettings(actionSetting As IDictionary(Of String, String)) As ITrayMenuAction
         ' The name is uppercased first, so "url" parses as URL. An unknown name throws
         ' ArgumentException. A numeric string that is not a defined member reaches Case Else.
-        Dim typeNum As Integer = CInt([Enum].Parse(GetType(modEnums.TrayMenuActionType), actionSetting("ActionType").ToUpperInvariant()))
-        Select Case CType(typeNum, modEnums.TrayMenuActionType)
+        Select Case CType([Enum].Parse(GetType(modEnums.TrayMenuActionType), actionSetting("ActionType").ToUpperInvariant()), modEnums.TrayMenuActionType)
             Case modEnums.TrayMenuActionType.URL
                 Return New URLTrayMenuAction(actionSetting("URL"), _utilityFunctions, _logger)
             Case modEnums.TrayMenuActionType.SVCEXE
@@ -171,9 +170,9 @@ Public Class CustomMenusRepository
         Return menuItem
     End Function
 
-    Private Function GetMenuSettingsFromRegistryKey(key As IRegistryKeyWrapper, name As String, defaultValue As String) As IDictionary(Of String, String)
+    Private Function GetMenuSettingsFromRegistryKey(key As IRegistryKeyWrapper, name As String, keyName As String) As IDictionary(Of String, String)
         Dim settings As String = String.Empty
-        Using clientCrypto As IClientCrypto = _clientCryptoFactory.CreateClientCryptor(defaultValue)
+        Using clientCrypto As IClientCrypto = _clientCryptoFactory.CreateClientCryptor(keyName)
             ' The value is decrypted with a cryptor created from the key name, then the
             ' surrounding braces are trimmed. A missing value throws here, and the caller logs it.
             settings = clientCrypto.Decrypt(key.GetValue(name).ToString()).Trim(New [Char]() {"{"c, "}"c})

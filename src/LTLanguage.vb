@@ -28,6 +28,15 @@ Public Class LTLanguage
     Public Event CultureInfoChanged()
 
     ''' <summary>
+    ''' Runs retranslate each time the culture changes until control is disposed; then the handler
+    ''' is removed, so that a closed window is neither kept alive nor translated again.
+    ''' </summary>
+    Public Sub RetranslateUntilDisposed(control As Control, retranslate As CultureInfoChangedEventHandler)
+        AddHandler CultureInfoChanged, retranslate
+        AddHandler control.Disposed, Sub() RemoveHandler CultureInfoChanged, retranslate
+    End Sub
+
+    ''' <summary>
     ''' The text of key in the current UI culture; else defaultValue; else, when that is empty,
     ''' the key itself.
     ''' </summary>

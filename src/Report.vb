@@ -9,9 +9,6 @@ Partial Public Class Report
     ''' </summary>
     Private ThisToolTip As ToolTip
 
-    ''' <summary>Retranslates this form when the culture changes; removed when the form is disposed.</summary>
-    Private RetranslateHandler As LTLanguage.CultureInfoChangedEventHandler
-
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -128,16 +125,11 @@ Partial Public Class Report
             ' translated too. The handler repeats it whenever the culture changes.
             AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
 
-            RetranslateHandler = Sub()
-                                     AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
-                                 End Sub
-            AddHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
+            AppContext.LanguageTool.RetranslateUntilDisposed(Me, Sub()
+                                                                     AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, True, True, True, True, True, True)
+                                                                 End Sub)
         Catch
         End Try
-    End Sub
-
-    Private Sub Report_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        If AppContext.LanguageTool IsNot Nothing Then RemoveHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
     End Sub
 
     Public Function GetEmailFromActDir(ByVal strUserName As String) As String

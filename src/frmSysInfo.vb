@@ -4,18 +4,11 @@ Imports System.Runtime.InteropServices
 
 Public Class frmSysInfo
 
-    ''' <summary>Retranslates this form when the culture changes; removed when the form is disposed.</summary>
-    Private RetranslateHandler As LTLanguage.CultureInfoChangedEventHandler
-
     ''' <summary>
     ''' Clear the shared reference so it no longer points at this form once it is closing.
     ''' </summary>
     Private Sub frmSysInfo_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         AppContext.frmSysInfoForm = Nothing
-    End Sub
-
-    Private Sub frmSysInfo_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
-        If AppContext.LanguageTool IsNot Nothing Then RemoveHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
     End Sub
 
     Private Sub frmSysInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -33,8 +26,7 @@ Public Class frmSysInfo
 
         Try
             AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
-            RetranslateHandler = Sub() AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True)
-            AddHandler AppContext.LanguageTool.CultureInfoChanged, RetranslateHandler
+            AppContext.LanguageTool.RetranslateUntilDisposed(Me, Sub() AppContext.LanguageTool.SmartReplaceAllObjectTextRecursively(Me, True, False, True, True, True, True, True))
 
         Catch
             'no language loaded

@@ -182,9 +182,9 @@ Public Class CustomMenusRepository
 
     ''' <summary>
     ''' Parses "Url":"a%20b","X":"1" into URL = "a b" and X = "1". Keys are uppercased and read
-    ''' without regard to case; values are URL-decoded. The text is split on every comma and colon, so a value holding either one
-    ''' must be encoded as %2C or %3A. A duplicate key throws, and a pair with no colon throws
-    ''' IndexOutOfRangeException.
+    ''' without regard to case; values are URL-decoded. The text is split on every comma and
+    ''' colon, so a value holding either one must be encoded as %2C or %3A. A duplicate key throws,
+    ''' and a pair with no colon throws IndexOutOfRangeException.
     ''' </summary>
     Private Function GetMenuSettingsFromMenuString(menuString As String) As IDictionary(Of String, String)
         Dim settings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
